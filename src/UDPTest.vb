@@ -1,0 +1,81 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+Imports System.Text
+
+Public Class UDPTest
+    Public Class UDPState
+        Public Property e As IPEndPoint
+        Public Property u As UdpClient
+    End Class
+
+    Dim _messageReceived As Boolean = False
+
+    Private Sub UDPTest_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ThreadPool.QueueUserWorkItem(AddressOf ReceiveMessages)
+    End Sub
+
+    Private Sub ReceiveMessages()
+        Dim receivePort As Integer = 0
+
+        Dim BroadcastEndPoint As New IPEndPoint(IPAddress.Broadcast, Port:=54632)
+
+        Dim udpClientR As New UdpClient
+
+        udpClientR.EnableBroadcast = True
+
+        Dim SendEndPoint As IPEndPoint
+        SendEndPoint = BroadcastEndPoint
+
+        Dim sendString As String = "Discover"
+        Dim sendBytes() As Byte = System.Text.Encoding.ASCII.GetBytes(sendString)
+
+        Dim sendPort, receiveIp As Integer
+        sendPort = 0
+        receiveIp = 0
+
+        Dim receiveEndPoint As New IPEndPoint(IPAddress.Any, Port:=54632)
+
+        Dim state As UDPState
+        state = New UDPState()
+        state.e = receiveEndPoint
+        state.u = udpClientR
+
+        udpClientR.Connect(IPAddress.Broadcast, 54632)
+
+        'Asynchronously receive messages
+        udpClientR.BeginReceive(New AsyncCallback(AddressOf ReceiveCallback), state)
+
+        Do While _messageReceived = False
+            System.Threading.Thread.Sleep(100)
+        Loop
+
+    End Sub
+
+    Private Sub ReceiveCallback(ByVal ar As IAsyncResult)
+
+        Dim u As UdpClient = CType(CType(ar.AsyncState, UDPState).u, UdpClient)
+
+        Dim e As IPEndPoint = CType(CType(ar.AsyncState, UDPState).e, IPEndPoint)
+
+        Try
+            Dim receiveBytes As Byte() = u.EndReceive(ar, e)
+            Dim receiveString As String = Encoding.ASCII.GetString(receiveBytes)
+
+            Dim data As String() = receiveString.Split(",")
+
+            Dim Values As Object() =
+                {data(0),
+                e.Address.ToString, data(1)}
+
+            _messageReceived = True
+
+        Catch ex As SocketException
+            Throw ex
+        Catch ex As Exception
+            Throw ex
+        End Try
+
+    End Sub
+
+End Class
