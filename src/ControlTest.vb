@@ -68,12 +68,13 @@ Public Class ControlTest
 
         ' Repeated clicks reuse the open connection instead of reconnecting.
         If tcp.Connected = False Then
-            tcp.Connect("192.168.8.12", 60000)
+            tcp.Connect(My.Settings.ControlTestAddress, 60000)
         End If
 
         If tcp.Connected Then
             stream = tcp.GetStream
             stream.Write(Tx, 0, Tx.Length)
+            rcvdBytes = stream.Read(recvMsg, 0, recvMsg.Length)
 
         End If
 

@@ -193,7 +193,6 @@ Partial Class frmMain
         Me.Sequence.ReadOnly = True
         Me.Sequence.Text = "Sequence"
         Me.Sequence.UseColumnTextForButtonValue = True
-        Me.Sequence.Visible = False
         Me.Sequence.Width = 80
         '
         'StatusBar1
@@ -273,6 +272,7 @@ Partial Class frmMain
         Me.Menu1.Location = New System.Drawing.Point(0, 0)
         Me.Menu1.Name = "Menu1"
         Me.Menu1.Padding = New System.Windows.Forms.Padding(5)
+        Me.Menu1.Renderer = New BorderlessToolStrip()
         Me.Menu1.Size = New System.Drawing.Size(99, 289)
         Me.Menu1.TabIndex = 0
         Me.Menu1.Text = "ToolStrip1"

@@ -34,7 +34,7 @@ Public Class frmMain
         ' send a udp message to all adapters on the lan
         _msgs = ""
         Const Port As Integer = 54632
-        Dim ep As IPEndPoint = New IPEndPoint(IPAddress.Broadcast, Port)
+        Dim ep As IPEndPoint = New IPEndPoint(IPAddress.Parse(My.Settings.DiscoveryAddress), Port)
         Dim cls As New UdpClient
         cls.EnableBroadcast = True
         Dim msg As String = "Discover"
@@ -122,7 +122,7 @@ Public Class frmMain
     End Sub
 
     Private Sub grdDiscover_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdDiscover.CellContentClick
-        ' Column 3 is Device Control, 4 is Set IP Address and 5 is the hidden Sequence. A row
+        ' Column 3 is Device Control, 4 is Set IP Address and 5 is Sequence. A row
         ' index of -1 is the header.
         Select Case e.ColumnIndex
             Case 3
@@ -247,7 +247,12 @@ Public Class frmMain
             AndAlso target.AbsolutePath = "/" _
             AndAlso String.IsNullOrEmpty(target.Query) _
             AndAlso String.IsNullOrEmpty(target.Fragment) Then
-            Process.Start(target.AbsoluteUri)
+            Try
+                Process.Start(target.AbsoluteUri)
+            Catch ex As System.ComponentModel.Win32Exception
+                ' Mono on Linux cannot open a URL itself; xdg-open hands it to the browser.
+                Process.Start("xdg-open", target.AbsoluteUri)
+            End Try
         End If
     End Sub
 

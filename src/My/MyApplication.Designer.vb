@@ -13,7 +13,14 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = Global.Discovery.frmMain
+            Select Case If(Me.CommandLineArgs.Count > 0, Me.CommandLineArgs(0), "")
+                Case "ControlTest"
+                    Me.MainForm = Global.Discovery.ControlTest
+                Case "UDPTest"
+                    Me.MainForm = Global.Discovery.UDPTest
+                Case Else
+                    Me.MainForm = Global.Discovery.frmMain
+            End Select
         End Sub
     End Class
 End Namespace

@@ -38,6 +38,24 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("255.255.255.255")>  _
+        Public ReadOnly Property DiscoveryAddress() As String
+            Get
+                Return CType(Me("DiscoveryAddress"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("192.168.8.12")>  _
+        Public ReadOnly Property ControlTestAddress() As String
+            Get
+                Return CType(Me("ControlTestAddress"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
