@@ -132,6 +132,8 @@ Partial Class frmMain
         DataGridViewCellStyle14.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle14.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.grdDiscover.RowHeadersDefaultCellStyle = DataGridViewCellStyle14
+        ' Mono needs rows of 24 pixels to paint the cells' text inside their padding.
+        Me.grdDiscover.RowTemplate.Height = 24
         Me.grdDiscover.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.grdDiscover.Size = New System.Drawing.Size(825, 289)
         Me.grdDiscover.TabIndex = 1
