@@ -97,7 +97,7 @@ Public Class SetIP
                 DiscoverForm.Discover()
             End If
 
-            Me.Dispose()
+            Me.Close()
         Catch ex As Exception
             Throw ex
         End Try
@@ -121,7 +121,7 @@ Public Class SetIP
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
