@@ -224,10 +224,11 @@ Public Class Units
         Return "404 Not Found"
     End Function
 
+    ''' <summary>Switches the outlet and answers with its name and new state.</summary>
     Private Function Switch(u As Unit, index As Integer, state As String) As String
         u.Outlets(index).State = state
         Write(u, String.Format("outlet {0} {1}", index, state))
-        Return String.Format("Outlet {0} {1}", index, state)
+        Return u.Outlets(index).Name & " " & state
     End Function
 
 #End Region
