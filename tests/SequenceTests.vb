@@ -14,9 +14,10 @@ Public Class SequenceTests
         Assert.Equal({3, 5, 4}, outlets.Select(Function(o) o.OutletIndex))
     End Sub
 
-    ''' <summary>Opens Sequence from the unit's row, checks its outlets, sets their order and presses the buttons.</summary>
-    Private Shared Sub Sequenced(unitName As String, user As String, password As String, outlets() As String,
-                                 orders As Dictionary(Of String, Integer), ParamArray buttons() As String)
+    ''' <summary>Opens Sequence from the unit's row, checks its outlets, sets their order, presses the buttons
+    ''' and gives the outlets the stand-in switched, with the time.</summary>
+    Private Shared Function Sequenced(unitName As String, user As String, password As String, outlets() As String,
+                                 orders As Dictionary(Of String, Integer), ParamArray buttons() As String) As List(Of Tuple(Of DateTime, String))
         Using units As New Units("127.0.0.1", Units.Sample())
             Ui.Run(
                 Sub()
@@ -37,35 +38,33 @@ Public Class SequenceTests
                     ClickCell(main, 5, unitName)
                     main.Close()
                 End Sub)
-            Switched = Lines(units, " outlet ").Select(Function(l) l.Split(" "c)).
+            Return Lines(units, " outlet ").Select(Function(l) l.Split(" "c)).
                 Select(Function(f) Tuple.Create(DateTime.ParseExact(f(0), "HH:mm:ss.fff", CultureInfo.InvariantCulture), f(3) & " " & f(4))).ToList()
         End Using
-    End Sub
+    End Function
 
-    Private Shared Switched As List(Of Tuple(Of DateTime, String))
-
-    Private Shared Sub AssertWait(seconds As Integer, after As Integer)
-        Dim waited As Double = (Switched(after + 1).Item1 - Switched(after).Item1).TotalSeconds
+    Private Shared Sub AssertWait(switched As List(Of Tuple(Of DateTime, String)), seconds As Integer, after As Integer)
+        Dim waited As Double = (switched(after + 1).Item1 - switched(after).Item1).TotalSeconds
         Assert.InRange(waited, seconds - 0.1, seconds + 0.9)
     End Sub
 
     <Fact>
     Public Sub SequenceSwitchesTheOrderedOutletsOnRisingAndOffFallingWithTheirWaits()
-        Sequenced("Rack A", "user", "password", {"3 Switch 1", "4 Router 2", "5 Server 1", "6 Storage 2", "7 Monitor 1"},
+        Dim switched = Sequenced("Rack A", "user", "password", {"3 Switch 1", "4 Router 2", "5 Server 1", "6 Storage 2", "7 Monitor 1"},
                   New Dictionary(Of String, Integer) From {{"Server", 1}, {"Router", 2}, {"Storage", 3}},
                   "btnSequence", "btnSequenceOff")
-        Assert.Equal({"5 ON", "4 ON", "6 ON", "6 OFF", "4 OFF", "5 OFF"}, Switched.Select(Function(s) s.Item2))
-        AssertWait(1, 0)
-        AssertWait(2, 1)
-        AssertWait(2, 3)
-        AssertWait(2, 4)
+        Assert.Equal({"5 ON", "4 ON", "6 ON", "6 OFF", "4 OFF", "5 OFF"}, switched.Select(Function(s) s.Item2))
+        AssertWait(switched, 1, 0)
+        AssertWait(switched, 2, 1)
+        AssertWait(switched, 2, 3)
+        AssertWait(switched, 2, 4)
     End Sub
 
     <Fact>
     Public Sub TheFourOutletModelSkipsTheMiddleFields()
-        Sequenced("Rack B", "admin", "rackb", {"3 Modem 1", "4 Firewall 2", "6 Camera 1", "7 Recorder 2"},
+        Dim switched = Sequenced("Rack B", "admin", "rackb", {"3 Modem 1", "4 Firewall 2", "6 Camera 1", "7 Recorder 2"},
                   New Dictionary(Of String, Integer) From {{"Camera", 1}}, "btnSequence")
-        Assert.Equal({"6 ON"}, Switched.Select(Function(s) s.Item2))
+        Assert.Equal({"6 ON"}, switched.Select(Function(s) s.Item2))
     End Sub
 
     <Fact>
