@@ -202,6 +202,7 @@ Public Class Sequence
             ' Any HTTP error status is treated as failed authentication. The dialog receives this
             ' form so it can set RetryAuthentication before it closes.
             If ex.Status = WebExceptionStatus.ProtocolError Then
+                ex.Response.Close()
                 Dim c As New Credentials()
                 c.SequenceForm = Me
                 c.ShowDialog()
@@ -384,22 +385,27 @@ Public Class Sequence
         Sorting(Of Outlet).SortList(sortedCopy, "SeqOrder")
 
         Dim cnt As Integer = 0
-        For Each o As Outlet In sortedCopy
-            If (o.SeqOrder > 0) Then
-                cnt += 1
-                If Me.SendOutletCommand(o, "ON") Then
-                    ' There is no wait after the last sequenced outlet. For example, three outlets
-                    ' give two waits.
-                    If cnt < total Then
-                        ' Delay is in seconds, so 5 becomes 5000 ms. The sleep blocks the UI
-                        ' thread, which is why the grid was refreshed first.
-                        Thread.Sleep(o.Delay * 1000)
+        Try
+            For Each o As Outlet In sortedCopy
+                If (o.SeqOrder > 0) Then
+                    cnt += 1
+                    If Me.SendOutletCommand(o, "ON") Then
+                        ' There is no wait after the last sequenced outlet. For example, three outlets
+                        ' give two waits.
+                        If cnt < total Then
+                            ' Delay is in seconds, so 5 becomes 5000 ms. The sleep blocks the UI
+                            ' thread, which is why the grid was refreshed first.
+                            Thread.Sleep(o.Delay * 1000)
+                        End If
                     End If
+
                 End If
 
-            End If
-
-        Next
+            Next
+        Catch ex As Exception
+            ' A failed command ends the sequence; the buttons and cursor are restored below.
+            MsgBox(ex.Message)
+        End Try
 
         Me.btnSequence.Enabled = True
         Me.btnSequenceOff.Enabled = True
@@ -449,18 +455,22 @@ Public Class Sequence
 
         Dim cnt As Integer = 0
 
-        For Each o As Outlet In sortedCopy
+        Try
+            For Each o As Outlet In sortedCopy
 
-            If (o.SeqOrder > 0) Then
-                cnt += 1
-                If Me.SendOutletCommand(o, "OFF") Then
-                    If cnt < total Then
-                        Thread.Sleep(o.Delay * 1000)
+                If (o.SeqOrder > 0) Then
+                    cnt += 1
+                    If Me.SendOutletCommand(o, "OFF") Then
+                        If cnt < total Then
+                            Thread.Sleep(o.Delay * 1000)
+                        End If
                     End If
                 End If
-            End If
 
-        Next
+            Next
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
 
         Me.btnSequence.Enabled = True
         Me.btnSequenceOff.Enabled = True

@@ -82,4 +82,30 @@ Public Class SequenceTests
                 End Sub)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AUnitThatDropsOffEndsTheSequenceWithAMessageAndTheFormStaysUsable()
+        Using units As New Units("127.0.0.1", Units.Sample())
+            Ui.Run(
+                Sub()
+                    Dim main As frmMain = Discovered()
+                    AnswerCredentials("user", "password")
+                    Answer(Of Sequence)(
+                        Sub(form)
+                            Find(Of DataGridView)(form, "DataGridView1").Rows(0).Cells("SequenceOrder").Value = 1
+                            units.Dispose()
+                            For Each button As String In {"btnSequence", "btnSequenceOff"}
+                                Dim message As Func(Of String) = AnswerMessageBox()
+                                Press(form, button)
+                                Assert.NotNull(message())
+                                Assert.True(Find(Of Button)(form, "btnSequence").Enabled AndAlso Find(Of Button)(form, "btnSequenceOff").Enabled)
+                                Assert.Equal(Cursors.Default, form.Cursor)
+                            Next
+                            form.Close()
+                        End Sub)
+                    ClickCell(main, 5, "Rack A")
+                    main.Close()
+                End Sub)
+        End Using
+    End Sub
 End Class
