@@ -66,25 +66,36 @@ Public Class ControlTest
         ' here.
         Tx = bHead.Concat(bloginMsg).Concat(checksum).ToArray
 
-        ' Repeated clicks reuse the open connection instead of reconnecting.
-        If tcp.Connected = False Then
-            tcp.Connect(My.Settings.ControlTestAddress, 60000)
-        End If
+        ' Repeated clicks reuse the open connection; a dropped one is replaced by a new client,
+        ' since a client cannot connect twice.
+        Try
+            If tcp.Connected = False Then
+                tcp.Close()
+                tcp = New TcpClient
+                tcp.Connect(My.Settings.ControlTestAddress, 60000)
+            End If
 
-        If tcp.Connected Then
-            stream = tcp.GetStream
-            stream.Write(Tx, 0, Tx.Length)
-            rcvdBytes = stream.Read(recvMsg, 0, recvMsg.Length)
+            If tcp.Connected Then
+                stream = tcp.GetStream
+                stream.Write(Tx, 0, Tx.Length)
+                rcvdBytes = stream.Read(recvMsg, 0, recvMsg.Length)
 
-        End If
+            End If
+        Catch ex As Exception
+            WriteToLog("Error: " + ex.Message + vbNewLine)
+            Exit Sub
+        End Try
 
         If recvMsg(5) = 1 Then
             WriteToLog("Logged In!" + vbNewLine)
         End If
 
-        Dim PingListenerStart As New Threading.ThreadStart(AddressOf PingListener)
-        listener = New Threading.Thread(PingListenerStart)
-        listener.Start()
+        ' One listener serves the connection; it reads tcp afresh, so it also serves a new client.
+        If listener Is Nothing OrElse Not listener.IsAlive Then
+            Dim PingListenerStart As New Threading.ThreadStart(AddressOf PingListener)
+            listener = New Threading.Thread(PingListenerStart)
+            listener.Start()
+        End If
 
         btnOutlet1ON.Enabled = True
         btO1OFF.Enabled = True
@@ -115,11 +126,11 @@ Public Class ControlTest
                         bytes(i) = 0
                     Next
 
-                    networkstream.Read(bytes, 0, CInt(tcp.ReceiveBufferSize))
+                    Dim count As Integer = networkstream.Read(bytes, 0, CInt(tcp.ReceiveBufferSize))
 
-                    ' Scans up to and including the first 255, which ends a reply; anything after
-                    ' it in the buffer is dropped.
-                    For i = 0 To tcp.ReceiveBufferSize - 1
+                    ' Scans the bytes read up to and including the first 255, which ends a reply;
+                    ' anything after it in the buffer is dropped.
+                    For i = 0 To count - 1
                         If bytes(i) <> 255 Then
                             returndata = returndata & String.Format("{0:x}", bytes(i))
                             ' The text view skips indexes 0 to 4.

@@ -38,4 +38,32 @@ Public Class ControlTestTests
                 End Sub)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub LoginReportsAnUnreachableUnitAndLogsInAgainAfterTheConnectionDrops()
+        Ui.Run(
+            Sub()
+                Dim form As New ControlTest()
+                form.Show()
+                Dim log As TextBox = Find(Of TextBox)(form, "txtStatus")
+                Press(form, "btnLogin")
+                Assert.StartsWith("Error:", log.Text)
+                Using units As New Units("127.0.0.1", Units.Sample())
+                    Press(form, "btnLogin")
+                    Assert.EndsWith("Logged In!" & vbNewLine, log.Text)
+                End Using
+                Dim off As Button = Find(Of Button)(form, "btO1OFF")
+                Assert.True(WaitFor(
+                    Function()
+                        If off.Enabled Then off.PerformClick()
+                        Return Not off.Enabled
+                    End Function, 5), log.Text)
+                Using units As New Units("127.0.0.1", Units.Sample())
+                    Press(form, "btnLogin")
+                    Assert.Single(Lines(units, "login user accepted"))
+                    Assert.EndsWith("Logged In!" & vbNewLine, log.Text)
+                End Using
+                form.Close()
+            End Sub)
+    End Sub
 End Class
