@@ -18,7 +18,7 @@ Public Class UDPTest
     Private Sub ReceiveMessages()
         Dim receivePort As Integer = 0
 
-        Dim BroadcastEndPoint As New IPEndPoint(IPAddress.Broadcast, Port:=54632)
+        Dim BroadcastEndPoint As New IPEndPoint(IPAddress.Parse(My.Settings.DiscoveryAddress), Port:=54632)
 
         Dim udpClientR As New UdpClient
 
@@ -41,7 +41,8 @@ Public Class UDPTest
         state.e = receiveEndPoint
         state.u = udpClientR
 
-        udpClientR.Connect(IPAddress.Broadcast, 54632)
+        ' Sent unconnected, so that units answering from their own addresses are heard.
+        udpClientR.Send(sendBytes, sendBytes.Length, SendEndPoint)
 
         'Asynchronously receive messages
         udpClientR.BeginReceive(New AsyncCallback(AddressOf ReceiveCallback), state)
@@ -49,6 +50,7 @@ Public Class UDPTest
         Do While _messageReceived = False
             System.Threading.Thread.Sleep(100)
         Loop
+        udpClientR.Close()
 
     End Sub
 
@@ -66,7 +68,7 @@ Public Class UDPTest
 
             Dim Values As Object() =
                 {data(0),
-                e.Address.ToString, data(1)}
+                e.Address.ToString, If(data.Length > 1, data(1), "")}
 
             _messageReceived = True
 
