@@ -81,6 +81,8 @@ Public Class frmMain
                 y = y + 1
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical)
+                ' A failed pass still counts, so a send that keeps failing ends after two.
+                y = y + 1
             End Try
         Loop
 
@@ -116,8 +118,10 @@ Public Class frmMain
             messageReceived = True
 
         Catch ex As SocketException
-
+            ' A failed receive still lets SendDiscovery start the next one.
+            messageReceived = True
         Catch ex As Exception
+            messageReceived = True
         End Try
     End Sub
 

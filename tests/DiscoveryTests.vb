@@ -64,4 +64,43 @@ Public Class DiscoveryTests
                 main.Dispose()
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ASendThatKeepsFailingIsReportedOnEachPassAndDiscoveryEnds()
+        Ui.Run(
+            Sub()
+                Settings("DiscoveryAddress") = "::1"
+                Try
+                    Dim main As New frmMain()
+                    main.Show()
+                    Dim boxes As New HashSet(Of Form)
+                    Assert.True(WaitFor(
+                        Function()
+                            For Each box As Form In Application.OpenForms.Cast(Of Form)().
+                                    Where(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.IsHandleCreated).ToList()
+                                If boxes.Add(box) Then box.BeginInvoke(New MethodInvoker(AddressOf box.Close))
+                            Next
+                            Return Status(main) = "0 Discovered"
+                        End Function, 10), Status(main))
+                    Assert.Equal(2, boxes.Count)
+                    main.Close()
+                Finally
+                    Settings("DiscoveryAddress") = "127.0.0.1"
+                End Try
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub UDPTestSendsDiscoverAndHearsTheAnswer()
+        Using units As New Units("127.0.0.1", Units.Sample())
+            Ui.Run(
+                Sub()
+                    Dim form As New UDPTest()
+                    form.Show()
+                    Dim received As FieldInfo = GetType(UDPTest).GetField("_messageReceived", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    Assert.True(WaitFor(Function() CBool(received.GetValue(form)), 5))
+                    form.Close()
+                End Sub)
+        End Using
+    End Sub
 End Class

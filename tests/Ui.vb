@@ -14,11 +14,14 @@ Friend Module Ui
 
     ''' <summary>Points the program's two address settings at the stand-in on loopback before any test sends.</summary>
     Sub New()
-        Dim settings As Configuration.ApplicationSettingsBase = CType(GetType(frmMain).Assembly.
-            GetType("Discovery.My.MySettings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
-        settings("DiscoveryAddress") = "127.0.0.1"
-        settings("ControlTestAddress") = "127.0.0.11"
+        Settings("DiscoveryAddress") = "127.0.0.1"
+        Settings("ControlTestAddress") = "127.0.0.11"
     End Sub
+
+    Public Function Settings() As Configuration.ApplicationSettingsBase
+        Return CType(GetType(frmMain).Assembly.GetType("Discovery.My.MySettings").GetProperty("Default").GetValue(Nothing),
+            Configuration.ApplicationSettingsBase)
+    End Function
 
     ''' <summary>Runs body as a freshly started program would, with no credentials kept in Globals.</summary>
     Public Sub Run(body As Action)
