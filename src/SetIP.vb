@@ -88,6 +88,7 @@ Public Class SetIP
                 Application.DoEvents()
                 System.Threading.Thread.Sleep(10)
             Loop
+            udpClientR.Close()
 
             If (_msgs.Count = 0) Then
                 MsgBox("No response from client.")
@@ -153,7 +154,10 @@ Public Class SetIP
             timesUp = True
 
         Catch ex As SocketException
+            ' A failed receive still lets SendCommunication start the next one.
+            messageReceived = True
         Catch ex As Exception
+            messageReceived = True
         End Try
 
     End Sub
@@ -196,6 +200,7 @@ Public Class SetIP
 
         Catch ex As WebException
             If ex.Status = WebExceptionStatus.ProtocolError Then
+                ex.Response.Close()
                 Dim authenticationFailed As New Credentials
                 authenticationFailed.SetIpForm = Me
                 authenticationFailed.ShowDialog()
