@@ -69,7 +69,7 @@ Public Class frmMain
                 ' therefore listens until the next tick.
                 Do While Not timesUp
                     ' Only one receive is pending at a time. The next one is started only after
-                    ' the callback has handled a reply.
+                    ' the callback has ended, with a reply or without.
                     If messageReceived Then
                         messageReceived = False
                         cls.BeginReceive(New AsyncCallback(AddressOf ReceiveCallback), state)
@@ -78,9 +78,9 @@ Public Class frmMain
                 Loop
 
                 x = x + 1
-                y = y + 1
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical)
+            Finally
                 ' A failed pass still counts, so a send that keeps failing ends after two.
                 y = y + 1
             End Try
@@ -115,12 +115,12 @@ Public Class frmMain
             If Not String.IsNullOrEmpty(_msgs) Then _msgs &= vbNewLine
             _msgs &= returnData
             ProcessMessages(returnData)
-            messageReceived = True
 
         Catch ex As SocketException
-            ' A failed receive still lets SendDiscovery start the next one.
-            messageReceived = True
+
         Catch ex As Exception
+        Finally
+            ' A failed receive still lets SendDiscovery start the next one.
             messageReceived = True
         End Try
     End Sub
