@@ -126,7 +126,7 @@ Public Class ControlTest
                         bytes(i) = 0
                     Next
 
-                    Dim count As Integer = networkstream.Read(bytes, 0, CInt(tcp.ReceiveBufferSize))
+                    Dim count As Integer = networkstream.Read(bytes, 0, tcp.ReceiveBufferSize)
 
                     ' Scans the bytes read up to and including the first 255, which ends a reply;
                     ' anything after it in the buffer is dropped.

@@ -114,7 +114,7 @@ Public Class Sequence
         If Int32.TryParse(_httpPort, tempHttpPort) Then
             ' The port is appended only when it is positive and not 80; for example, 8080 gives
             ' "host:8080".
-            If Int32.Parse(tempHttpPort) > 0 And Int32.Parse(tempHttpPort) <> 80 Then
+            If tempHttpPort > 0 And tempHttpPort <> 80 Then
                 _domain += ":" & tempHttpPort
             End If
         End If
@@ -170,7 +170,7 @@ Public Class Sequence
             ' returns no outlets.
             Dim row() As String = PageString.Split(ChrW(255))
             If row.Length >= 8 Then
-                Me._modelNumber = row(5).ToString()
+                Me._modelNumber = row(5)
             End If
 
             ' Only the designer columns are shown, bound through DataPropertyName.
@@ -378,7 +378,7 @@ Public Class Sequence
         Dim sortedCopy As New List(Of Outlet)
         For Each temp As Outlet In Me._outlets
             ' Sorting a copy keeps _outlets, the grid's DataSource, in its original row order.
-            sortedCopy.Add(CType(temp, Outlet))
+            sortedCopy.Add(temp)
         Next
         ' List.Sort is not stable, so outlets that share an order number are switched in no fixed
         ' order.
@@ -445,7 +445,7 @@ Public Class Sequence
         'Sort a copy of the outlets in descending order of SeqOrder
         Dim sortedCopy As New List(Of Outlet)
         For Each temp As Outlet In Me._outlets
-            sortedCopy.Add(CType(temp, Outlet))
+            sortedCopy.Add(temp)
         Next
         ' The wait after each OFF uses the delay of the outlet just switched off, so delays are
         ' not mirrored. With orders 1, 2, 3 and delays 2, 5, 9, ON waits 2 s then 5 s, while OFF

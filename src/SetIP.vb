@@ -36,7 +36,7 @@ Public Class SetIP
         _domain = _IPAddress
         Dim portVal As Integer = 0
         If (Integer.TryParse(_httpPort, portVal)) Then
-            If Integer.Parse(portVal) > 0 And Integer.Parse(portVal) <> 80 Then
+            If portVal > 0 And portVal <> 80 Then
                 _domain += ":" + _httpPort
             End If
         End If
@@ -138,9 +138,9 @@ Public Class SetIP
 
     Private Sub ReceiveCallback(ByVal ar As IAsyncResult)
 
-        Dim u As UdpClient = CType(CType(ar.AsyncState, UDPState).u, UdpClient)
+        Dim u As UdpClient = CType(ar.AsyncState, UDPState).u
 
-        Dim e As IPEndPoint = CType(CType(ar.AsyncState, UDPState).e, IPEndPoint)
+        Dim e As IPEndPoint = CType(ar.AsyncState, UDPState).e
 
         If u.Client Is Nothing Then Return
 

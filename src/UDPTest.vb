@@ -56,9 +56,9 @@ Public Class UDPTest
 
     Private Sub ReceiveCallback(ByVal ar As IAsyncResult)
 
-        Dim u As UdpClient = CType(CType(ar.AsyncState, UDPState).u, UdpClient)
+        Dim u As UdpClient = CType(ar.AsyncState, UDPState).u
 
-        Dim e As IPEndPoint = CType(CType(ar.AsyncState, UDPState).e, IPEndPoint)
+        Dim e As IPEndPoint = CType(ar.AsyncState, UDPState).e
 
         Try
             Dim receiveBytes As Byte() = u.EndReceive(ar, e)

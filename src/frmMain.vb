@@ -167,7 +167,7 @@ Public Class frmMain
                 If messages.Length >= 8 Then
                     Dim row(2) As Object
                     row(0) = messages(0)
-                    Dim prt As String = messages(7).ToString.Trim
+                    Dim prt As String = messages(7).Trim
                     If prt = "80" Then
                         row(1) = messages(3).Trim
                     Else
