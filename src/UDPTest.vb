@@ -16,23 +16,14 @@ Public Class UDPTest
     End Sub
 
     Private Sub ReceiveMessages()
-        Dim receivePort As Integer = 0
-
         Dim BroadcastEndPoint As New IPEndPoint(IPAddress.Parse(My.Settings.DiscoveryAddress), Port:=54632)
 
         Dim udpClientR As New UdpClient
 
         udpClientR.EnableBroadcast = True
 
-        Dim SendEndPoint As IPEndPoint
-        SendEndPoint = BroadcastEndPoint
-
         Dim sendString As String = "Discover"
         Dim sendBytes() As Byte = System.Text.Encoding.ASCII.GetBytes(sendString)
-
-        Dim sendPort, receiveIp As Integer
-        sendPort = 0
-        receiveIp = 0
 
         Dim receiveEndPoint As New IPEndPoint(IPAddress.Any, Port:=54632)
 
@@ -42,7 +33,7 @@ Public Class UDPTest
         state.u = udpClientR
 
         ' Sent unconnected, so that units answering from their own addresses are heard.
-        udpClientR.Send(sendBytes, sendBytes.Length, SendEndPoint)
+        udpClientR.Send(sendBytes, sendBytes.Length, BroadcastEndPoint)
 
         'Asynchronously receive messages
         udpClientR.BeginReceive(New AsyncCallback(AddressOf ReceiveCallback), state)

@@ -39,7 +39,6 @@ Public Class frmMain
         cls.EnableBroadcast = True
         Dim msg As String = "Discover"
         Dim btMsg() As Byte = System.Text.Encoding.ASCII.GetBytes(msg)
-        Dim x As Integer = 0
         Dim y As Integer = 0
 
         ClearRows()
@@ -47,8 +46,6 @@ Public Class frmMain
 
         Thread.Sleep(50)
         SetDiscovering(True, "Discovering...", Nothing)
-
-        Dim remoteIPEndPoint As New IPEndPoint(IPAddress.Any, 0)
 
         Dim state = New UDPState()
         state.e = ep
@@ -59,8 +56,7 @@ Public Class frmMain
             Try
                 timesUp = False
 
-                cls.Send(System.Text.Encoding.ASCII.GetBytes(msg), msg.Length, ep)
-                x = 0
+                cls.Send(btMsg, btMsg.Length, ep)
 
 
                 cls.BeginReceive(New AsyncCallback(AddressOf ReceiveCallback), state)
@@ -76,8 +72,6 @@ Public Class frmMain
                     End If
                     Thread.Sleep(10)
                 Loop
-
-                x = x + 1
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical)
             Finally
