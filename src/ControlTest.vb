@@ -24,18 +24,6 @@ Public Class ControlTest
 
     Private Sub btnLogin_Click(sender As Object, e As EventArgs) Handles btnLogin.Click
 
-        Dim msg(3) As Byte
-        msg(0) = 192
-        msg(1) = 168
-        msg(2) = 8
-        msg(3) = 20
-
-        Dim ipaddr As New IPAddress(msg)
-        Dim ep As IPEndPoint = New IPEndPoint(ipaddr, 60000)
-
-        Dim client As IPEndPoint = ep
-
-        Dim cu As Integer = 0
         Dim rcvdBytes As Integer
 
         Dim recvMsg(251) As Byte
@@ -43,7 +31,6 @@ Public Class ControlTest
         Dim bHead() As Byte = {254, 16, 0, 2, 2}
         Dim bloginMsg() As Byte = System.Text.Encoding.ASCII.GetBytes("user|password")
         Dim checksum() As Byte = {0, 255}
-        Dim bMsg() As Byte = {254, 9, 0, 32, 1, 1, 1, 0, 0, 0, 0, 42, 255}
 
 
         Dim i As Integer = 0
@@ -152,13 +139,9 @@ Public Class ControlTest
 
                     returndata = returndata & vbNewLine & vbNewLine
                     returndataAscii = returndataAscii & vbNewLine & vbNewLine
-                    Dim s As String
-                    Dim b As [Byte]()
                     ' A 1 in byte 3 marks a ping; it gets the fixed acknowledgement and its hex
                     ' dump is not logged.
                     If bytes(3) = 1 Then
-                        s = "Ping Response Sent."
-                        b = bAck
                         networkstream.Write(bAck, 0, bAck.Length)
                     Else
                         WriteToLog(returndata)
@@ -207,9 +190,6 @@ Public Class ControlTest
     Private Sub btnOutlet1ON_Click(sender As Object, e As EventArgs) Handles btnOutlet1ON.Click
         'TurnOnOffOutletDescription[255]Checksum[1byte]
         Dim o1on() As Byte = {254, 10, 0, 128, 2, 48, 48, 48, 49, 124, 57, 57, 57, 255}
-        Dim responseasciiString As String = ""
-        Dim tmpResponseData As String = ""
-        Dim response(251) As Byte
 
         Try
 
@@ -233,9 +213,6 @@ Public Class ControlTest
     Private Sub btO1OFF_Click(sender As Object, e As EventArgs) Handles btO1OFF.Click
         ''#switchOutlet[255]Checksum[1byte]
         Dim o1off() As Byte = {254, 9, 0, 65, 1, 1, 0, 0, 0, 0, 0, 74, 255}
-        Dim responseasciiString As String = ""
-        Dim tmpResponseData As String = ""
-        Dim response(251) As Byte
 
         Try
 
