@@ -149,10 +149,6 @@ Public Class Sequence
         Dim response As HttpWebResponse = Nothing
 
         Try
-            Dim ascii As ASCIIEncoding = New ASCIIEncoding()
-            Dim postData As String = "something"
-            Dim data As Byte() = ascii.GetBytes(postData)
-
             response = CType(request.GetResponse(), HttpWebResponse)
             Console.WriteLine("Content length is {0}", response.ContentLength)
             Console.WriteLine("Content type is {0}", response.ContentType)
@@ -241,9 +237,6 @@ Public Class Sequence
         request.PreAuthenticate = True
 
         Try
-            Dim ascii As ASCIIEncoding = New ASCIIEncoding()
-            Dim postData As String = "something"
-            Dim data As Byte() = ascii.GetBytes(postData)
             Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
             Dim receiveStream As Stream = response.GetResponseStream()
             Dim encode As Encoding = System.Text.Encoding.UTF7

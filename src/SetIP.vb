@@ -62,9 +62,6 @@ Public Class SetIP
     Private Sub SendCommunication(ByVal send As String)
         Dim udpClientR As New UdpClient
         Dim ip As New IPEndPoint(IPAddress.Parse(_IPAddress), Port:=54632)
-        Dim _RemoteIpEndPoint As IPEndPoint = ip
-        Dim IpID As Int16 = 0
-        Dim ReceiveEndPoint As New IPEndPoint(IPAddress.Parse(_IPAddress), 0)
 
         Dim state As UDPState
         state = New UDPState()
@@ -182,9 +179,6 @@ Public Class SetIP
 
         Dim httpResponse As HttpWebResponse = Nothing
         Try
-            Dim encoding As New System.Text.ASCIIEncoding() 'Use UTF8Encoding for XML data
-            Dim userInfo As String = "something"
-            Dim postBytes As Byte() = encoding.GetBytes(userInfo)
             httpResponse = CType(request.GetResponse, HttpWebResponse)
 
             Console.WriteLine("Content length is {0}", httpResponse.ContentLength)
