@@ -195,9 +195,9 @@ Public Class SetIP
         Catch ex As WebException
             If ex.Status = WebExceptionStatus.ProtocolError Then
                 ex.Response.Close()
-                Dim authenticationFailed As New Credentials
-                authenticationFailed.SetIpForm = Me
-                authenticationFailed.ShowDialog()
+                Dim credentialsDialog As New Credentials
+                credentialsDialog.SetIpForm = Me
+                credentialsDialog.ShowDialog()
                 _authenticationFailed = True
             Else
                 MsgBox(ex.Message)
