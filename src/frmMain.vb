@@ -51,15 +51,15 @@ Public Class frmMain
         state.e = ep
         state.u = cls
 
+        ' No receive is pending yet, so the first pass whose send succeeds starts one below.
+        messageReceived = True
+
         'send twice, then read
         Do While y < 2
             Try
                 timesUp = False
 
                 cls.Send(btMsg, btMsg.Length, ep)
-
-
-                cls.BeginReceive(New AsyncCallback(AddressOf ReceiveCallback), state)
 
                 ' Timer1 sets timesUp on the UI thread every 10000 ms. Each of the two passes
                 ' therefore listens until the next tick.
